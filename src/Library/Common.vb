@@ -47,7 +47,7 @@ Namespace Passwordstate
 
             Return "<style type=""text/css"">" & Environment.NewLine &
                 "body { font-family: Arial, Helvetica, sans-serif; font-size: 9pt; margin: 0; }" & Environment.NewLine &
-                ".outerPageContainer, .innerPageContainer, .paddingContainer { width: 100%; }" & Environment.NewLine &
+                ".outerPageContainer, .innerPageContainer, .paddingContainer, .mainPanel { width: 100%; }" & Environment.NewLine &
                 ".paddingContainer { padding: 10px; box-sizing: border-box; }" & Environment.NewLine &
                 ".title { font-size: 12pt; font-weight: bold; }" & Environment.NewLine &
                 ".line { height: 1px; background-color: #999999; margin: 5px 0 10px 0; }" & Environment.NewLine &
