@@ -105,7 +105,15 @@ Public Class Chromium
         Socket.Dispose()
         Browser.Kill()
         Browser.WaitForExit(10000)
-        Directory.Delete(Profile, True)
+        ' Chromium's helper processes may still be writing to the profile for a moment.
+        For Attempt As Integer = 1 To 50
+            Try
+                Directory.Delete(Profile, True)
+                Exit For
+            Catch ex As IOException
+                Thread.Sleep(100)
+            End Try
+        Next
     End Sub
 
 End Class
