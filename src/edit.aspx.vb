@@ -24,7 +24,6 @@ Partial Class admin_licenses_edit
                 Response.Redirect("/error/nonsecurityadmin.aspx", True)
             End If
 
-            Dim strResetLockOut As String = ""
             Dim myTable As DataTable = New DataTable
             Dim dr As DataRow
 
@@ -93,11 +92,11 @@ Partial Class admin_licenses_edit
         End If
 
         If Request.QueryString("LicenseType") = "Password Reset Portal" Then
-            Dim NoOfLicenses As Int32 = PasswordResetPortal.License.ValidateLicenseKey
+            PasswordResetPortal.License.ValidateLicenseKey()
         End If
 
         If Request.QueryString("LicenseType") = "Remote Site Locations" Then
-            Dim NoOfLicenses As Int32 = License.ValidateRemoteSiteLicenseKey
+            License.ValidateRemoteSiteLicenseKey()
         End If
 
         ' If we're updating the Maintenance expiration date, we'll delete notifications, otherwise they don't go away
@@ -123,10 +122,6 @@ Partial Class admin_licenses_edit
         Dim myConnection As OleDbConnection
         Dim myCommand As OleDbCommand
         Dim strSQL As String = ""
-        Dim StatusMsg As String = ""
-        Dim iRowsAffected As Integer
-        Dim NewGuuid As Object = Nothing
-
 
         Try
             myConnection = New OleDbConnection("Provider=SQLNCLI11;" & ConfigurationManager.ConnectionStrings("PasswordstateConnectionString").ConnectionString)
@@ -140,7 +135,7 @@ Partial Class admin_licenses_edit
             myCommand.Parameters.AddWithValue("TrialPeriod", TrialKey.Text)
             myConnection.Open()
 
-            iRowsAffected = myCommand.ExecuteNonQuery()
+            myCommand.ExecuteNonQuery()
 
             myCommand.Dispose()
             myConnection.Dispose()
@@ -150,9 +145,9 @@ Partial Class admin_licenses_edit
 
         Catch ex As Exception
             ' Errors are stored in the session and logged, not rethrown, so the caller carries on.
-            System.Web.HttpContext.Current.Session("ErrorCode") = ex.Message.ToString()
-            System.Web.HttpContext.Current.Session("stacktrace") = ex.StackTrace.ToString()
-            Common.AddDebugInfoData("General Error", "Error Code = " & ex.Message.ToString() & ", StackTrace = " & ex.StackTrace.ToString(), "Error")
+            System.Web.HttpContext.Current.Session("ErrorCode") = ex.Message
+            System.Web.HttpContext.Current.Session("stacktrace") = ex.StackTrace
+            Common.AddDebugInfoData("General Error", "Error Code = " & ex.Message & ", StackTrace = " & ex.StackTrace, "Error")
         End Try
 
     End Sub
@@ -165,9 +160,7 @@ Partial Class admin_licenses_edit
 
         Dim myConnection As OleDbConnection
         Dim myCommand As OleDbCommand
-        Dim iRowsAffected As Integer
         Dim strSQL As String = ""
-        Dim StatusMsg As String = ""
 
         myConnection = New OleDbConnection("Provider=SQLNCLI11;" & ConfigurationManager.ConnectionStrings("PasswordstateConnectionString").ConnectionString)
 
@@ -177,7 +170,7 @@ Partial Class admin_licenses_edit
         myCommand.Parameters.AddWithValue("NotificationType", NotificationType)
         myConnection.Open()
 
-        iRowsAffected = myCommand.ExecuteNonQuery()
+        myCommand.ExecuteNonQuery()
 
         myConnection.Close()
         myCommand.Dispose()

@@ -6,7 +6,8 @@ Imports System.Threading
 Imports Xunit
 
 ''' <summary>
-''' Job 8 runs only in a browser: the page in headless Chromium, driven over its DevTools protocol.
+''' The required fields stop Save only in a browser: the page in headless Chromium, driven over its
+''' DevTools protocol.
 ''' </summary>
 <Collection("Licence page")>
 Public Class RequiredFieldTests
