@@ -21,7 +21,7 @@ Namespace ASP
         ''' Holds the wrapped dependency list built once by the first instance. FrameworkInitialize
         ''' reuses it for every request.
         ''' </summary>
-        Private Shared fileDependencies As Object
+        Private Shared wrappedFileDependencies As Object
 
         <DebuggerNonUserCode>
         Public Sub New()
@@ -36,7 +36,7 @@ Namespace ASP
                 dependencies(1) = "~/admin/licenses/edit.aspx.vb"
                 ' These dependencies tie responses to both files, so a change to either one
                 ' invalidates any cached copy.
-                fileDependencies = GetWrappedFileDependencies(dependencies)
+                wrappedFileDependencies = GetWrappedFileDependencies(dependencies)
                 initialized = True
             End If
             ' ScriptTimeout is in seconds, so 30,000,000 allows about 347 days (30,000,000 /
@@ -693,7 +693,7 @@ Namespace ASP
             BuildControlTree(Me)
             ' This uses the shared list built in the constructor. It runs after the tree is built
             ' and before input validation is enabled.
-            AddWrappedFileDependencies(fileDependencies)
+            AddWrappedFileDependencies(wrappedFileDependencies)
             ' This turns on request validation for form, query string and cookie values. Each
             ' collection is checked when first read and throws HttpRequestValidationException on
             ' markup-like text such as "<x". A registration key containing such text is rejected
