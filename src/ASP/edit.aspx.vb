@@ -108,20 +108,13 @@ Namespace ASP
             Dim head As New HtmlHead("head")
             Head1 = head
             head.ID = "Head1"
-            Dim link As HtmlLink = BuildStyleSheetLink()
-            Dim scripts As LiteralControl
-            Dim pageTitle As HtmlTitle
-            Dim lit As Literal
             ' Items render in the order they are added. The stylesheet comes first, then the
             ' scripts, the title and litHead.
             Dim parser As IParserAccessor = head
-            parser.AddParsedSubObject(link)
-            scripts = BuildLiteralControl5()
-            parser.AddParsedSubObject(scripts)
-            pageTitle = BuildPageTitle()
-            parser.AddParsedSubObject(pageTitle)
-            lit = BuildControlLitHead()
-            parser.AddParsedSubObject(lit)
+            parser.AddParsedSubObject(BuildStyleSheetLink())
+            parser.AddParsedSubObject(BuildLiteralControl5())
+            parser.AddParsedSubObject(BuildPageTitle())
+            parser.AddParsedSubObject(BuildControlLitHead())
             Return head
         End Function
 
@@ -400,21 +393,12 @@ Namespace ASP
             ' all, so TrialKey is never posted until code sets Visible to True. The child controls
             ' still exist in the tree.
             container.Visible = False
-            Dim tableStart As LiteralControl = BuildLiteralControl22()
-            Dim trialLabel As Label
-            Dim cellBreak As LiteralControl
-            Dim trialBox As TextBox
-            Dim tableEnd As LiteralControl
             Dim parser As IParserAccessor = container
-            parser.AddParsedSubObject(tableStart)
-            trialLabel = BuildControlLabel6()
-            parser.AddParsedSubObject(trialLabel)
-            cellBreak = BuildLiteralControl23()
-            parser.AddParsedSubObject(cellBreak)
-            trialBox = BuildControlTrialKey()
-            parser.AddParsedSubObject(trialBox)
-            tableEnd = BuildLiteralControl24()
-            parser.AddParsedSubObject(tableEnd)
+            parser.AddParsedSubObject(BuildLiteralControl22())
+            parser.AddParsedSubObject(BuildControlLabel6())
+            parser.AddParsedSubObject(BuildLiteralControl23())
+            parser.AddParsedSubObject(BuildControlTrialKey())
+            parser.AddParsedSubObject(BuildLiteralControl24())
             Return container
         End Function
 
@@ -441,9 +425,8 @@ Namespace ASP
             button.ApplyStyleSheetSkin(Me)
             button.ID = "SaveButton"
             button.CssClass = "stLink2"
-            Dim caption As LiteralControl = BuildLiteralControl26()
             Dim parser As IParserAccessor = button
-            parser.AddParsedSubObject(caption)
+            parser.AddParsedSubObject(BuildLiteralControl26())
             Return button
         End Function
 
@@ -468,9 +451,8 @@ Namespace ASP
             button.CssClass = "stLink2"
             ' Cancel skips validation, so it posts back even while the required fields are empty.
             button.CausesValidation = False
-            Dim caption As LiteralControl = BuildLiteralControl28()
             Dim parser As IParserAccessor = button
-            parser.AddParsedSubObject(caption)
+            parser.AddParsedSubObject(BuildLiteralControl28())
             Return button
         End Function
 
@@ -630,23 +612,14 @@ Namespace ASP
             ' validators only work inside a server form.
             form1 = form
             form.ID = "form1"
-            Dim leading As LiteralControl = BuildLiteralControl8()
-            Dim manager As Telerik.Web.UI.RadScriptManager
-            Dim containerStart As LiteralControl
-            Dim panel As Telerik.Web.UI.RadAjaxPanel
-            Dim containerEnd As LiteralControl
             Dim parser As IParserAccessor = form
-            parser.AddParsedSubObject(leading)
+            parser.AddParsedSubObject(BuildLiteralControl8())
             ' The Telerik AJAX controls need a script manager in the form. It is added before
             ' MainPanel, which is the RadAjaxPanel that relies on it.
-            manager = BuildControlRadScriptManager1()
-            parser.AddParsedSubObject(manager)
-            containerStart = BuildLiteralControl9()
-            parser.AddParsedSubObject(containerStart)
-            panel = BuildControlMainPanel()
-            parser.AddParsedSubObject(panel)
-            containerEnd = BuildLiteralControl34()
-            parser.AddParsedSubObject(containerEnd)
+            parser.AddParsedSubObject(BuildControlRadScriptManager1())
+            parser.AddParsedSubObject(BuildLiteralControl9())
+            parser.AddParsedSubObject(BuildControlMainPanel())
+            parser.AddParsedSubObject(BuildLiteralControl34())
             Return form
         End Function
 
@@ -664,26 +637,15 @@ Namespace ASP
             ' Culture is set before the tree is built, so culture-dependent values created below
             ' use it.
             InitializeCulture()
-            Dim doctype As LiteralControl = BuildLiteralControl2()
-            Dim htmlStart As LiteralControl
-            Dim head As HtmlHead
-            Dim bodyStart As LiteralControl
-            Dim form As HtmlForm
-            Dim bodyEnd As LiteralControl
             ' Children are rendered in the order they are added here: doctype, html tag, head,
             ' body start, form, closing tags.
             Dim parser As IParserAccessor = pageControl
-            parser.AddParsedSubObject(doctype)
-            htmlStart = BuildLiteralControl3()
-            parser.AddParsedSubObject(htmlStart)
-            head = BuildControlHead1()
-            parser.AddParsedSubObject(head)
-            bodyStart = BuildLiteralControl7()
-            parser.AddParsedSubObject(bodyStart)
-            form = BuildControlForm1()
-            parser.AddParsedSubObject(form)
-            bodyEnd = BuildLiteralControl35()
-            parser.AddParsedSubObject(bodyEnd)
+            parser.AddParsedSubObject(BuildLiteralControl2())
+            parser.AddParsedSubObject(BuildLiteralControl3())
+            parser.AddParsedSubObject(BuildControlHead1())
+            parser.AddParsedSubObject(BuildLiteralControl7())
+            parser.AddParsedSubObject(BuildControlForm1())
+            parser.AddParsedSubObject(BuildLiteralControl35())
         End Sub
 
         <DebuggerNonUserCode>
